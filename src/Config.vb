@@ -380,7 +380,12 @@ Module Config
         'Clear the selected item
         Dim result As Integer
         ' Passing a null string as the value removes the key from the section.
-        result = WritePrivateProfileString(Section, Key, vbNullString, ConfigFile)
+        Try
+            result = WritePrivateProfileString(Section, Key, vbNullString, ConfigFile)
+        Catch ex As NullReferenceException
+            ' Mono removes the key, then fails to copy the null string back after the call.
+            result = 1
+        End Try
         If result = 0 Then
             'Unsucessful, return false
             Return False
