@@ -1,0 +1,64 @@
+''' <summary>
+''' The settings store: Config's public calls, through the Windows-API stand-in, on a fresh INI file.
+''' </summary>
+Public Class ConfigTests
+    Inherits TempIniTest
+
+    <Fact>
+    Public Sub KeyIsWrittenAndReadBackWithDefaultForMissingOnes()
+        Assert.True(WriteKey("Advanced", "TextEditor", "mousepad"))
+        Assert.True(WriteKey("Advanced", "Flag", "True"))
+        Assert.Equal("mousepad", ReadStringKey("advanced", "texteditor", "notepad"))
+        Assert.Equal("1", ReadStringKey("Advanced", "Flag"))
+        Assert.Equal("notepad", ReadStringKey("Advanced", "Missing", "notepad"))
+        Assert.Equal("x", ReadStringKey("NoSection", "TextEditor", "x"))
+        Assert.Contains("[Advanced]", File.ReadAllText(ConfigFile))
+    End Sub
+
+    <Fact>
+    Public Sub ReadIntKeyFallsBackToDefaultOutsideMinMax()
+        WriteKey("Paths", "Count", "15")
+        Assert.Equal(15, ReadIntKey("Paths", "Count", 5))
+        Assert.Equal(5, ReadIntKey("Paths", "Count", 5, 1, 10))
+        Assert.Equal(5, ReadIntKey("Paths", "Count", 5, 20, Nothing))
+        Assert.Equal(7, ReadIntKey("Paths", "Missing", 7, 1, 10))
+    End Sub
+
+    <Fact>
+    Public Sub SectionNamesAndSectionEntriesAreListed()
+        WriteKey("One", "a", "1")
+        WriteKey("Two", "b", "x=y")
+        WriteKey("Two", "c", "3")
+        Assert.Equal(New String() {"One", "Two"}, ReadSectionNames())
+        Dim pairs() As KeyPair = ReadSection("Two")
+        Assert.Equal(2, pairs.Length)
+        Assert.Equal("b", pairs(0).Key)
+        Assert.Equal("x=y", pairs(0).Value)
+        Assert.Equal("c", pairs(1).Key)
+        Assert.Equal("3", pairs(1).Value)
+    End Sub
+
+    <Fact>
+    Public Sub ClearKeyAndDeleteSectionRemoveOnlyWhatTheyName()
+        WriteKey("One", "a", "1")
+        WriteKey("One", "b", "2")
+        WriteKey("Two", "c", "3")
+        Assert.True(ClearKey("one", "A"))
+        Assert.Equal("gone", ReadStringKey("One", "a", "gone"))
+        Assert.Equal("2", ReadStringKey("One", "b"))
+        Assert.True(DeleteSection("two"))
+        Assert.Equal(New String() {"One"}, ReadSectionNames())
+        Assert.Equal("2", ReadStringKey("One", "b"))
+    End Sub
+
+    <Fact>
+    Public Sub BackupIsRestoredOverLaterChanges()
+        WriteKey("One", "a", "before")
+        Assert.True(Backup())
+        WriteKey("One", "a", "after")
+        Assert.True(RestoreBackup())
+        Assert.Equal("before", ReadStringKey("One", "a"))
+        File.Delete(ConfigFile & ".bak")
+        Assert.False(RestoreBackup())
+    End Sub
+End Class
