@@ -398,10 +398,10 @@ Public Class frmFileLister
         ' Define and expand paths to usable variables so we don't lose them whenever we do a cmbPath.Text lookup
         If Not IsDropBoxFull() Then
             ' A relative path is taken from the program folder, not the current directory: "logs"
-            ' becomes StartupPath & "\logs".
+            ' becomes StartupPath & "\logs" ("\" being the platform's separator here and below).
             RunVars.ListPath = ListSettings.Path
             If Not System.IO.Path.IsPathRooted(RunVars.ListPath) Then
-                If Not RunVars.ListPath.StartsWith("\") Then RunVars.ListPath = "\" & RunVars.ListPath
+                If Not RunVars.ListPath.StartsWith(IO.Path.DirectorySeparatorChar) Then RunVars.ListPath = IO.Path.DirectorySeparatorChar & RunVars.ListPath
                 RunVars.ListPath = Application.StartupPath & RunVars.ListPath
             End If
             If Not IO.Directory.Exists(RunVars.ListPath) Then
@@ -409,9 +409,9 @@ Public Class frmFileLister
                 InvokeCleanup(False)
                 Exit Sub
             End If
-            ' The trailing "\" lets ListFiles and "%e" strip ListPath from full paths. With
+            ' The trailing separator lets ListFiles and "%e" strip ListPath from full paths. With
             ' "C:\data\", a file in "C:\data\a" gets "%e" = "a\".
-            If Not RunVars.ListPath.EndsWith("\") Then RunVars.ListPath = RunVars.ListPath & "\"
+            If Not RunVars.ListPath.EndsWith(IO.Path.DirectorySeparatorChar) Then RunVars.ListPath = RunVars.ListPath & IO.Path.DirectorySeparatorChar
         Else
             ' ListFiles and GetFiles test for this marker to use the dropped items. Since the
             ' marker never occurs in a real path, "%e" keeps full paths in this mode.
@@ -990,28 +990,28 @@ Public Class frmFileLister
                     If Not IsDir Then returnstr += CalcFileHash(FileInf.FullName, CType(op.Options, HashOpOptions).HashAlgorithm)
                 Case OFOpcodeEnum.Path
                     If Not IsDir Then
-                        ' The root is stripped, so "C:\data\a.txt" gives "data\". Together with
-                        ' "%d" ("C:\") this rebuilds the folder. A "\" is added unless the line so
-                        ' far already ends with one.
-                        returnstr += FileInf.DirectoryName.Replace(System.IO.Path.GetPathRoot(FileInf.DirectoryName), "")
-                        If Not returnstr.EndsWith("\") Then returnstr += "\"
+                        ' The root is stripped from the start, so "C:\data\a.txt" gives "data\".
+                        ' Together with "%d" ("C:\") this rebuilds the folder. A separator is added
+                        ' unless the line so far already ends with one.
+                        returnstr += FileInf.DirectoryName.Substring(System.IO.Path.GetPathRoot(FileInf.DirectoryName).Length)
+                        If Not returnstr.EndsWith(IO.Path.DirectorySeparatorChar) Then returnstr += IO.Path.DirectorySeparatorChar
                     Else
                         ' For a folder, the parent path minus the root is written: "C:\data\a"
                         ' gives "data\".
-                        returnstr += FileInf.Parent.FullName.Replace(System.IO.Path.GetPathRoot(FileInf.ToString), "") & "\"
+                        returnstr += FileInf.Parent.FullName.Substring(System.IO.Path.GetPathRoot(FileInf.ToString).Length) & IO.Path.DirectorySeparatorChar
                     End If
                 Case OFOpcodeEnum.RelativePath
                     If Not IsDir Then
-                        Dim dummy As String = FileInf.DirectoryName & "\"
+                        Dim dummy As String = FileInf.DirectoryName & IO.Path.DirectorySeparatorChar
                         ' With ListPath "C:\data\", a file in "C:\data\a" gives "a\", and a file
                         ' directly in the listed folder gives "".
                         returnstr += dummy.Replace(RunVars.ListPath, "")
                     Else
-                        Dim dummy As String = FileInf.FullName & "\"
+                        Dim dummy As String = FileInf.FullName & IO.Path.DirectorySeparatorChar
                         dummy = dummy.Replace(RunVars.ListPath, "")
                         ' For a folder the result is its parent's relative path: "C:\data\a\b"
                         ' gives "a\" after both replacements.
-                        returnstr += dummy.Replace(FileInf.Name & "\", "")
+                        returnstr += dummy.Replace(FileInf.Name & IO.Path.DirectorySeparatorChar, "")
                     End If
                 Case OFOpcodeEnum.DriveLetter
                     returnstr += System.IO.Path.GetPathRoot(FileInf.ToString())
