@@ -13,6 +13,19 @@ Public MustInherit Class TempIniTest
         ConfigFile = Path.Combine(Folder, "FileLister.ini")
     End Sub
 
+    ''' <summary>
+    ''' Runs the listing as menu Run does and pumps the form's messages until the run has ended.
+    ''' </summary>
+    Protected Shared Sub RunAndWait(ByVal form As frmFileLister)
+        form.mnuRun.PerformClick()
+        Dim until As Date = Date.Now.AddSeconds(30)
+        Do While form.mnuRun.Text <> "Run" AndAlso Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        Assert.Equal("Run", form.mnuRun.Text)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Folder, True)
     End Sub
