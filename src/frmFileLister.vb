@@ -476,11 +476,11 @@ Public Class frmFileLister
         ' (Re-)initialize RunVars. Shouldn't take up too many cycles. Done to preserve prior stuff for debugging, but also make sure we aren't loading previous loops.
         RunVars.OutputFormat = New ArrayList
 
-        ' The regex is built once per run. Compiled suits matching every file, CultureInvariant
-        ' keeps case rules independent of locale, and Singleline lets "." match a newline.
-        If ListSettings.Regex Then RunVars.RegexPattern = New System.Text.RegularExpressions.Regex(ListSettings.SearchPattern, System.Text.RegularExpressions.RegexOptions.Compiled Or System.Text.RegularExpressions.RegexOptions.CultureInvariant Or System.Text.RegularExpressions.RegexOptions.Singleline)
-
         Try
+            ' The regex is built once per run. Compiled suits matching every file, CultureInvariant
+            ' keeps case rules independent of locale, and Singleline lets "." match a newline. A
+            ' syntax error ends the run through the general handler below.
+            If ListSettings.Regex Then RunVars.RegexPattern = New System.Text.RegularExpressions.Regex(ListSettings.SearchPattern, System.Text.RegularExpressions.RegexOptions.Compiled Or System.Text.RegularExpressions.RegexOptions.CultureInvariant Or System.Text.RegularExpressions.RegexOptions.Singleline)
             ' The format is compiled first, so a MyError syntax error stops the run before any
             ' line is written.
             CompileOutputFormat(ListSettings.LineFormat)
