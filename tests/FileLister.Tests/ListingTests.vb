@@ -1,33 +1,169 @@
 ''' <summary>
-''' Listing a folder to a file, through the main form as menu Run starts it.
+''' Listing through the main form as menu Run starts it: to a file or the clipboard, with
+''' wildcards or regex, and the output-file options.
 ''' </summary>
 Public Class ListingTests
     Inherits TempIniTest
 
     <Fact>
     Public Sub ListsFilesAndFoldersToAFileWithPathsRelativeToTheListedFolder()
-        Dim root As String = Path.Combine(Folder, "lt")
-        Directory.CreateDirectory(Path.Combine(root, "sub", "deep"))
-        File.WriteAllText(Path.Combine(root, "a.txt"), "a")
-        File.WriteAllText(Path.Combine(root, "sub", "b.log"), "bb")
-        File.WriteAllText(Path.Combine(root, "sub", "deep", "c.txt"), "ccc")
-        Dim output As String = Path.Combine(Folder, "out.txt")
+        Dim root As String = MakeTree()
         Dim noRoot As String = root.Substring(1)
-        Using form As New frmFileLister
-            form.Show()
-            form.cmbPath.Text = root
-            form.cmbFormat.Text = "%d%p%f|%p|%e%n"
-            form.cmbFileDirList.SelectedIndex = FileOrDirListEnum.FilesAndDirs
-            form.cmbOutputFile.Text = output
-            RunAndWait(form)
-            Assert.Equal("Pattern Matches: 3, Items Output: 5", form.lblCurDir.Text)
-            form.Close()
-        End Using
+        Dim form As frmFileLister = ShowForm(root, "%d%p%f|%p|%e%n", Path.Combine(Folder, "out.txt"))
+        form.cmbFileDirList.SelectedIndex = FileOrDirListEnum.FilesAndDirs
         Assert.Equal(New String() {
             root & "/sub/deep/c.txt|" & noRoot & "/sub/deep/|sub/deep/",
             root & "/sub/deep\|" & noRoot & "/sub/|sub/",
             root & "/sub/b.log|" & noRoot & "/sub/|sub/",
             root & "/sub\|" & noRoot & "/|",
-            root & "/a.txt|" & noRoot & "/|"}, File.ReadAllLines(output))
+            root & "/a.txt|" & noRoot & "/|"}, RunAndWait(form))
+        Assert.Equal("Pattern Matches: 3, Items Output: 5", form.lblCurDir.Text)
+    End Sub
+
+    <Fact>
+    Public Sub FilesDirsChoiceTraverseAndSortAreObeyed()
+        Dim root As String = MakeTree()
+        File.WriteAllText(Path.Combine(root, "0.txt"), "")
+        Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(Folder, "out.txt"))
+        form.chkSort.Checked = True
+        form.cmbFileDirList.SelectedIndex = FileOrDirListEnum.DirsOnly
+        Assert.Equal(New String() {"deep\", "sub\"}, RunAndWait(form))
+        ' Files are still matched and counted when only folders are written.
+        Assert.Equal("Pattern Matches: 4, Items Output: 2", form.lblCurDir.Text)
+        form.cmbFileDirList.SelectedIndex = FileOrDirListEnum.FilesOnly
+        Assert.Equal(New String() {"c.txt", "b.log", "0.txt", "a.txt"}, RunAndWait(form))
+        form.chkRecursive.Checked = False
+        form.cmbFileDirList.SelectedIndex = FileOrDirListEnum.FilesAndDirs
+        Assert.Equal(New String() {"sub\", "0.txt", "a.txt"}, RunAndWait(form))
+    End Sub
+
+    <Fact>
+    Public Sub FolderLineReportsTheSizeOfTheMatchedFilesDirectlyInside()
+        Dim root As String = MakeTree()
+        File.WriteAllText(Path.Combine(root, "sub", "e.txt"), "eeeee")
+        Dim form As frmFileLister = ShowForm(root, "%f %s{B}%n", Path.Combine(Folder, "out.txt"))
+        form.chkSort.Checked = True
+        form.cmbSearchPattern.Text = "*.txt"
+        form.cmbFileDirList.SelectedIndex = FileOrDirListEnum.FilesAndDirs
+        Assert.Equal(New String() {"c.txt 3B", "deep\ 3B", "e.txt 5B", "sub\ 5B", "a.txt 1B"}, RunAndWait(form))
+    End Sub
+
+    <Fact>
+    Public Sub SeveralWildcardPatternsListTheFilesOfEach()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(Folder, "out.txt"))
+        form.cmbSearchPattern.Text = "*.log|*.txt"
+        Assert.Equal(New String() {"c.txt", "b.log", "a.txt"}, RunAndWait(form))
+    End Sub
+
+    <Fact>
+    Public Sub WildcardPatternsSplitOnTheOptionsDelimiterSkippingEmptyPieces()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(Folder, "out.txt"))
+        ProgramOptions.SearchPatternDelim = ";"c
+        form.chkRecursive.Checked = False
+        ' Results of several pieces are sorted, and a file matching two pieces is listed twice.
+        form.cmbSearchPattern.Text = "a*;;*.txt;"
+        Assert.Equal(New String() {"a.txt", "a.txt"}, RunAndWait(form))
+    End Sub
+
+    <Fact>
+    Public Sub RegexMatchesFileNamesAndFillsCaptureGroups()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%v{1}-%v{2}-%v-%v{9}|%f%n", Path.Combine(Folder, "out.txt"))
+        form.chkRegex.Checked = True
+        form.cmbSearchPattern.Text = "^(\w)\.(txt)$"
+        Assert.Equal(New String() {"c-txt-c.txt-|c.txt", "a-txt-a.txt-|a.txt"}, RunAndWait(form))
+    End Sub
+
+    <Fact>
+    Public Sub RegexInvertAndFullPathChangeWhatMatches()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%v|%f%n", Path.Combine(Folder, "out.txt"))
+        form.chkRegex.Checked = True
+        form.cmbSearchPattern.Text = "\.txt$"
+        form.chkReverseMatching.Checked = True
+        ' Inverted hits have no groups.
+        Assert.Equal(New String() {"|b.log"}, RunAndWait(form))
+        form.chkReverseMatching.Checked = False
+        form.chkFullPath.Checked = True
+        form.cmbSearchPattern.Text = "sub/\w"
+        Assert.Equal(New String() {"sub/d|c.txt", "sub/b|b.log"}, RunAndWait(form))
+        ' Unchecking regex clears both options.
+        form.chkRegex.Checked = False
+        Assert.False(form.chkFullPath.Checked Or form.chkFullPath.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub CopiesTheListingToTheClipboardTrimmed()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%f %n")
+        form.cmbSearchPattern.Text = "*.txt"
+        RunAndWait(form)
+        Assert.Equal("c.txt " & vbCrLf & "a.txt", Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub AppendedOutputIsOpenedInTheTextEditorWhenTheRunCompletes()
+        Dim root As String = MakeTree()
+        Dim opened As String = Path.Combine(Folder, "opened.txt")
+        Dim editor As String = Path.Combine(Folder, "editor.sh")
+        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "cp ""$1"" " & opened & vbLf)
+        Process.Start("chmod", "+x " & editor).WaitForExit()
+        Dim output As String = Path.Combine(Folder, "out.txt")
+        File.WriteAllText(output, "before" & vbCrLf)
+        Dim form As frmFileLister = ShowForm(root, "%f%n", output)
+        ProgramOptions.TextEditor = editor
+        form.cmbSearchPattern.Text = "*.log"
+        form.chkAppendOutput.Checked = True
+        form.chkOpenComplete.Checked = True
+        Assert.Equal(New String() {"before", "b.log"}, RunAndWait(form))
+        Dim until As Date = Date.Now.AddSeconds(10)
+        Do Until File.Exists(opened) OrElse Date.Now > until
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.Equal(File.ReadAllText(output), File.ReadAllText(opened))
+    End Sub
+
+    <Fact>
+    Public Sub BufferedOutputIsCompleteAndExecuteFallsBackToTheEditor()
+        Dim root As String = MakeTree()
+        Dim opened As String = Path.Combine(Folder, "opened.txt")
+        Dim editor As String = Path.Combine(Folder, "editor.sh")
+        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "cp ""$1"" " & opened & vbLf)
+        Process.Start("chmod", "+x " & editor).WaitForExit()
+        Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(Folder, "out.txt"))
+        ProgramOptions.TextEditor = editor
+        form.chkBufferOutput.Checked = True
+        form.chkOpenComplete.Checked = True
+        ' Open and Execute exclude each other.
+        form.chkExecComplete.Checked = True
+        Assert.False(form.chkOpenComplete.Checked)
+        Assert.Equal(New String() {"c.txt", "b.log", "a.txt"}, RunAndWait(form))
+        ' No program here opens a .txt file, so the text editor is used instead.
+        Dim until As Date = Date.Now.AddSeconds(10)
+        Do Until File.Exists(opened) OrElse Date.Now > until
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.True(File.Exists(opened))
+    End Sub
+
+    <Fact>
+    Public Sub RunAgainStopsTheRunAndEnablesTheControls()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(Folder, "out.txt"))
+        form.mnuRun.PerformClick()
+        ' The listing waits for the form to show its progress, so it is stopped before any line.
+        Threading.Thread.Sleep(300)
+        Assert.Equal("Stop", form.mnuRun.Text)
+        Assert.False(form.fraOptions.Enabled Or form.mnuReset.Enabled)
+        form.mnuRun.PerformClick()
+        Assert.Equal("Run", form.mnuRun.Text)
+        Assert.True(form.fraOptions.Enabled And form.mnuReset.Enabled)
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Next
+        Assert.Equal("", File.ReadAllText(Path.Combine(Folder, "out.txt")))
     End Sub
 End Class
