@@ -61,4 +61,28 @@ Public Class ConfigTests
         File.Delete(ConfigFile & ".bak")
         Assert.False(RestoreBackup())
     End Sub
+
+    <Fact>
+    Public Sub SectionIsReplacedClearedAndTheFileEmptied()
+        WriteKey("One", "a", "1")
+        WriteKey("One", "b", "2")
+        Assert.True(WriteSection("One", New KeyPair() {New KeyPair("c", "True")}))
+        Assert.Equal("1", ReadStringKey("One", "c"))
+        Assert.Equal("none", ReadStringKey("One", "a", "none"))
+        Assert.True(ClearSection("One"))
+        Assert.Equal(New String() {"One"}, ReadSectionNames())
+        Assert.Equal("", ReadSection("One", True))
+        Assert.True(Clear())
+        Assert.Equal(0, New FileInfo(ConfigFile).Length)
+    End Sub
+
+    <Fact>
+    Public Sub LongSectionListGrowsTheBufferUntilItFits()
+        For i As Integer = 0 To 99
+            WriteKey("Section number " & i, "k", "v")
+        Next
+        Dim names() As String = ReadSectionNames()
+        Assert.Equal(100, names.Length)
+        Assert.Equal("Section number 99", names(99))
+    End Sub
 End Class

@@ -83,7 +83,9 @@ Public MustInherit Class TempIniTest
                     If Not dialog.Modal OrElse answered.Contains(dialog) Then Continue For
                     If answered.Count < steps.Length Then
                         answered.Add(dialog)
-                        steps(answered.Count - 1)(dialog)
+                        ' Answered after this tick returns, so that a dialog it opens is answered too.
+                        Dim answer As Action(Of Form) = steps(answered.Count - 1)
+                        dialog.BeginInvoke(Sub() answer(dialog))
                     ElseIf Date.Now > seen.AddSeconds(10) Then
                         dialog.Close()
                     End If
