@@ -5,6 +5,25 @@
 Public Class ListingTests
     Inherits TempIniTest
 
+    ''' <summary>
+    ''' Sets the options' text editor to a script that copies the file it opens; returns the copy's path.
+    ''' </summary>
+    Private Function UseCopyingEditor() As String
+        Dim editor As String = Path.Combine(Folder, "editor.sh")
+        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "cp ""$1"" " & Folder & "/opened.txt" & vbLf)
+        Process.Start("chmod", "+x " & editor).WaitForExit()
+        ProgramOptions.TextEditor = editor
+        Return Path.Combine(Folder, "opened.txt")
+    End Function
+
+    Private Shared Function WaitForFile(ByVal name As String) As String
+        Dim until As Date = Date.Now.AddSeconds(10)
+        Do Until (File.Exists(name) AndAlso New FileInfo(name).Length > 0) OrElse Date.Now > until
+            Threading.Thread.Sleep(20)
+        Loop
+        Return File.ReadAllText(name)
+    End Function
+
     <Fact>
     Public Sub ListsFilesAndFoldersToAFileWithPathsRelativeToTheListedFolder()
         Dim root As String = MakeTree()
@@ -106,34 +125,22 @@ Public Class ListingTests
     <Fact>
     Public Sub AppendedOutputIsOpenedInTheTextEditorWhenTheRunCompletes()
         Dim root As String = MakeTree()
-        Dim opened As String = Path.Combine(Folder, "opened.txt")
-        Dim editor As String = Path.Combine(Folder, "editor.sh")
-        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "cp ""$1"" " & opened & vbLf)
-        Process.Start("chmod", "+x " & editor).WaitForExit()
         Dim output As String = Path.Combine(Folder, "out.txt")
         File.WriteAllText(output, "before" & vbCrLf)
         Dim form As frmFileLister = ShowForm(root, "%f%n", output)
-        ProgramOptions.TextEditor = editor
+        Dim opened As String = UseCopyingEditor()
         form.cmbSearchPattern.Text = "*.log"
         form.chkAppendOutput.Checked = True
         form.chkOpenComplete.Checked = True
         Assert.Equal(New String() {"before", "b.log"}, RunAndWait(form))
-        Dim until As Date = Date.Now.AddSeconds(10)
-        Do Until File.Exists(opened) OrElse Date.Now > until
-            Threading.Thread.Sleep(20)
-        Loop
-        Assert.Equal(File.ReadAllText(output), File.ReadAllText(opened))
+        Assert.Equal(File.ReadAllText(output), WaitForFile(opened))
     End Sub
 
     <Fact>
     Public Sub BufferedOutputIsCompleteAndExecuteFallsBackToTheEditor()
         Dim root As String = MakeTree()
-        Dim opened As String = Path.Combine(Folder, "opened.txt")
-        Dim editor As String = Path.Combine(Folder, "editor.sh")
-        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "cp ""$1"" " & opened & vbLf)
-        Process.Start("chmod", "+x " & editor).WaitForExit()
         Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(Folder, "out.txt"))
-        ProgramOptions.TextEditor = editor
+        Dim opened As String = UseCopyingEditor()
         form.chkBufferOutput.Checked = True
         form.chkOpenComplete.Checked = True
         ' Open and Execute exclude each other.
@@ -141,11 +148,7 @@ Public Class ListingTests
         Assert.False(form.chkOpenComplete.Checked)
         Assert.Equal(New String() {"c.txt", "b.log", "a.txt"}, RunAndWait(form))
         ' No program here opens a .txt file, so the text editor is used instead.
-        Dim until As Date = Date.Now.AddSeconds(10)
-        Do Until File.Exists(opened) OrElse Date.Now > until
-            Threading.Thread.Sleep(20)
-        Loop
-        Assert.True(File.Exists(opened))
+        Assert.Equal(File.ReadAllText(Path.Combine(Folder, "out.txt")), WaitForFile(opened))
     End Sub
 
     <Fact>
