@@ -304,7 +304,7 @@ int PathCompactPathA(void *hdc, char *path, unsigned int dx)
     other = strrchr(path, '/');
     len = (int)strlen(path);
     if (len <= fit) return 1;
-    if (other > slash) slash = other;
+    if (other && (!slash || other > slash)) slash = other;
     name = slash ? slash : path;
     result = calloc(len + 4, 1);
     keep = fit - 3 - (int)strlen(name);
