@@ -1570,7 +1570,11 @@ Public Class frmFileLister
     End Sub
 
     Private Sub frmFileLister_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        If e.KeyCode = Keys.Return Then RunList()
+        If e.KeyCode = Keys.Return Then
+            ' Handled, so that on Mono a ComboBox does not pass the same Return on a second time.
+            e.Handled = True
+            RunList()
+        End If
     End Sub
 
     Private Function CalcFileHash(ByRef filepath As String, ByVal HashType As HashTypes) As String

@@ -16,6 +16,10 @@ Public Class ListingTests
         Return Path.Combine(Folder, "opened.txt")
     End Function
 
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XSetInputFocus Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal display As IntPtr) As Integer
+
     Private Shared Function WaitForFile(ByVal name As String) As String
         Dim until As Date = Date.Now.AddSeconds(10)
         Do Until (File.Exists(name) AndAlso New FileInfo(name).Length > 0) OrElse Date.Now > until
@@ -37,6 +41,27 @@ Public Class ListingTests
             root & "/sub\|" & noRoot & "/|",
             root & "/a.txt|" & noRoot & "/|"}, RunAndWait(form))
         Assert.Equal("Pattern Matches: 3, Items Output: 5", form.lblCurDir.Text)
+    End Sub
+
+    <Fact>
+    Public Sub EnterInAComboBoxWritesTheListingOnce()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(Folder, "out.txt"))
+        form.cmbSearchPattern.Text = "*.log"
+        ' With no window manager, the form is made active by giving its window the X input focus.
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(display, form.Handle, 2, IntPtr.Zero)
+        XCloseDisplay(display)
+        form.cmbSearchPattern.Focus()
+        ' On Mono the box and its inner text box both pass the key on to the form's KeyDown.
+        SendKeys.SendWait("{ENTER}")
+        Dim until As Date = Date.Now.AddSeconds(10)
+        Do Until form.lblCurDir.Text.StartsWith("Pattern") OrElse Date.Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        Assert.Equal("Pattern Matches: 1, Items Output: 1", form.lblCurDir.Text)
+        Assert.Equal(New String() {"b.log"}, File.ReadAllLines(form.cmbOutputFile.Text))
     End Sub
 
     <Fact>
