@@ -43,13 +43,13 @@ Public Class frmOptionsDiag
     Private Sub cmdDefDate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDefDate.Click
         Dim TempDate As New frmDateDiag
         Dim Result As String = TempDate.MyShowDialog(Me)
-        If Result.Length > 0 Then txtDefDate.Text = Result
+        If Result IsNot Nothing AndAlso Result.Length > 0 Then txtDefDate.Text = Result
     End Sub
 
     Private Sub cmdDefAttrib_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDefAttrib.Click
         Dim TempAttrib As New frmAttribDiag
         Dim Result As String = TempAttrib.MyShowDialog(Me)
-        If Result.Length > 0 Then txtDefAttrib.Text = Result
+        If Result IsNot Nothing AndAlso Result.Length > 0 Then txtDefAttrib.Text = Result
     End Sub
 
     Private Sub cmdDefHash_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDefHash.Click

@@ -109,6 +109,24 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub CancellingTheDateAndAttributesDialogsOfOptionsKeepsTheirBoxes()
+        Dim form As frmFileLister = ShowForm()
+        WithDialogs(Sub() form.mnuOptions.PerformClick(),
+                    Sub(dialog)
+                        Dim options As frmOptionsDiag = dialog
+                        options.txtDefDate.Text = "yyyy"
+                        options.txtDefAttrib.Text = "RH"
+                        options.cmdDefDate.PerformClick()
+                        options.cmdDefAttrib.PerformClick()
+                        options.cmdOK.PerformClick()
+                    End Sub,
+                    Sub(dialog) dialog.Close(),
+                    Sub(dialog) dialog.Close())
+        Assert.Equal("yyyy", ProgramOptions.DefaultDateTimeFormat)
+        Assert.Equal("RH", ProgramOptions.DefaultAttribFormat)
+    End Sub
+
+    <Fact>
     Public Sub SuccessfulRunsKeepTheLastTwentyEntriesOfEachCombo()
         Dim root As String = MakeTree()
         WriteKey("Paths", "Count", "25")

@@ -71,10 +71,12 @@ Public MustInherit Class TempIniTest
 
     ''' <summary>
     ''' Does what opens modal dialogs, answering each dialog in turn with the next step, as a person
-    ''' would; a dialog no step answers is closed after ten seconds.
+    ''' would; a dialog no step answers is closed after ten seconds. A step that throws closes its
+    ''' dialog, and what it threw is thrown here.
     ''' </summary>
     Protected Shared Sub WithDialogs(ByVal open As Action, ByVal ParamArray steps() As Action(Of Form))
         Dim answered As New List(Of Form)
+        Dim failure As Exception = Nothing
         Dim seen As Date = Date.Now
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
@@ -85,7 +87,14 @@ Public MustInherit Class TempIniTest
                         answered.Add(dialog)
                         ' Answered after this tick returns, so that a dialog it opens is answered too.
                         Dim answer As Action(Of Form) = steps(answered.Count - 1)
-                        dialog.BeginInvoke(Sub() answer(dialog))
+                        dialog.BeginInvoke(Sub()
+                                               Try
+                                                   answer(dialog)
+                                               Catch ex As Exception
+                                                   failure = ex
+                                                   dialog.Close()
+                                               End Try
+                                           End Sub)
                     ElseIf Date.Now > seen.AddSeconds(10) Then
                         dialog.Close()
                     End If
@@ -98,6 +107,7 @@ Public MustInherit Class TempIniTest
         Finally
             timer.Stop()
         End Try
+        If failure IsNot Nothing Then Throw failure
         Assert.Equal(steps.Length, answered.Count)
     End Sub
 
