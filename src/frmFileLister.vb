@@ -430,9 +430,10 @@ Public Class frmFileLister
                 If Not OutPathTemp.StartsWith("\") Then OutPathTemp = "\" & OutPathTemp
                 OutPathTemp = Application.StartupPath & OutPathTemp
             End If
-            If Not IO.Directory.Exists(OutPathTemp) Then IO.Directory.CreateDirectory(OutPathTemp) ' Dedicated stream below to catch exceptions, so we don't need a check here
 
             Try 'Open the file
+                ' A folder that cannot be made is reported by the Catch below, as a file that cannot be opened is.
+                If Not IO.Directory.Exists(OutPathTemp) Then IO.Directory.CreateDirectory(OutPathTemp)
                 If ListSettings.AppendOutput Then
                     'path, append, encoder, buffersize
                     RunVars.OutputFileStream = New IO.StreamWriter(RunVars.OutputFilePath, True, System.Text.Encoding.Default, 1048576)

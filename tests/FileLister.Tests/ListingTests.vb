@@ -139,6 +139,27 @@ Public Class ListingTests
     End Sub
 
     <Fact>
+    Public Sub AnOutputFolderThatCannotBeMadeIsReportedAndEndsTheRun()
+        Dim root As String = MakeTree()
+        Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(root, "a.txt", "out.txt"))
+        Dim caption As String = Nothing
+        WithDialogs(Sub()
+                        form.mnuRun.PerformClick()
+                        Dim until As Date = Date.Now.AddSeconds(30)
+                        Do While form.mnuRun.Text <> "Run" AndAlso Date.Now < until
+                            Application.DoEvents()
+                            Threading.Thread.Sleep(5)
+                        Loop
+                    End Sub,
+                    Sub(dialog)
+                        caption = dialog.Text
+                        dialog.Close()
+                    End Sub)
+        Assert.Equal("File Error", caption)
+        Assert.Equal("Run", form.mnuRun.Text)
+    End Sub
+
+    <Fact>
     Public Sub CopiesTheListingToTheClipboardTrimmed()
         Dim root As String = MakeTree()
         Dim form As frmFileLister = ShowForm(root, "%f %n")
