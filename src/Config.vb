@@ -316,8 +316,8 @@ Module Config
             Else
                 buffer &= New String(" "c, Len(buffer))
             End If
-            ReturnLength = GetPrivateProfileString(Section, Key, DefaultValue, buffer, size, ConfigFile)
-        Loop Until ReturnLength <> buffer.Length - 2
+            ReturnLength = GetPrivateProfileString(Section, Key, DefaultValue, buffer, Len(buffer), ConfigFile)
+        Loop Until ReturnLength <> buffer.Length - 1
         'Resize to the return length
         buffer = buffer.Substring(0, ReturnLength)
         'If nothing returned, use the default value

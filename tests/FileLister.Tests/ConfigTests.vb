@@ -13,6 +13,10 @@ Public Class ConfigTests
         Assert.Equal("notepad", ReadStringKey("Advanced", "Missing", "notepad"))
         Assert.Equal("x", ReadStringKey("NoSection", "TextEditor", "x"))
         Assert.Contains("[Advanced]", File.ReadAllText(ConfigFile))
+        ' A value longer than the first buffer of 255 characters comes back whole.
+        Dim longValue As String = New String("x"c, 300)
+        WriteKey("Paths", "Path0", longValue)
+        Assert.Equal(longValue, ReadStringKey("Paths", "Path0"))
     End Sub
 
     <Fact>
