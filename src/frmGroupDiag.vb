@@ -13,11 +13,13 @@ Public Class frmGroupDiag
             Dim MyMatches As System.Text.RegularExpressions.MatchCollection
 
             ' Matches parentheses not escaped by a backslash and not opening with '?', so
-            ' non-capturing and lookaround groups are not listed.
-            MyMatches = System.Text.RegularExpressions.Regex.Matches(RegexString, "(?<!\\)\((?!\?)([^)]+)\)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            ' non-capturing and lookaround groups are not listed. The match takes no width and
+            ' captures the group up to its balancing ")", so a nested group is listed after the
+            ' one holding it, in the order its "(" gives its number.
+            MyMatches = System.Text.RegularExpressions.Regex.Matches(RegexString, "(?<!\\)(?=(\((?!\?)(?>\\.|[^\\()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\)))", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             lstGroupSelect.Items.Add("Group 0: Full Match")
             For iItem As Integer = 1 To MyMatches.Count
-                lstGroupSelect.Items.Add("Group " & CStr(iItem) & ": " & MyMatches(iItem - 1).Value)
+                lstGroupSelect.Items.Add("Group " & CStr(iItem) & ": " & MyMatches(iItem - 1).Groups(1).Value)
             Next
         Catch
             'An exception occured

@@ -32,7 +32,7 @@ Public Class DialogTests
     Public Sub FormatDialogsReturnWhatIsPickedAndNothingWhenCancelled()
         Dim form As frmFileLister = ShowForm(Folder, "")
         form.chkRegex.Checked = True
-        form.cmbSearchPattern.Text = "^(\w+)(?:x)(\d)$"
+        form.cmbSearchPattern.Text = "^((\w)\w*)(?:x)(\d)$"
         WithDialogs(Sub()
                         form.mnuInsFormat.MenuItems(4).PerformClick()
                         form.mnuInsFormat.MenuItems(5).PerformClick()
@@ -72,12 +72,12 @@ Public Class DialogTests
                     End Sub,
                     Sub(dialog)
                         Dim groups As frmGroupDiag = dialog
-                        ' Only capturing groups are listed.
-                        Assert.Equal(New Object() {"Group 0: Full Match", "Group 1: (\w+)", "Group 2: (\d)"}, groups.lstGroupSelect.Items.Cast(Of Object).ToArray())
-                        groups.lstGroupSelect.SelectedIndex = 2
+                        ' Only capturing groups are listed, a nested one after the group holding it.
+                        Assert.Equal(New Object() {"Group 0: Full Match", "Group 1: ((\w)\w*)", "Group 2: (\w)", "Group 3: (\d)"}, groups.lstGroupSelect.Items.Cast(Of Object).ToArray())
+                        groups.lstGroupSelect.SelectedIndex = 3
                         groups.cmdOK.PerformClick()
                     End Sub)
-        Assert.Equal("%m{D}%x{RSp}%z{SHA256}%i{, , 3, "" ""}%i%v{2}", form.cmbFormat.Text)
+        Assert.Equal("%m{D}%x{RSp}%z{SHA256}%i{, , 3, "" ""}%i%v{3}", form.cmbFormat.Text)
     End Sub
 
     <Fact>
