@@ -33,6 +33,9 @@ Public Class frmDateDiag
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         ' An empty box leaves ReturnPattern as it was, which starts as "" (the default).
         If txtPattern.Text.Length > 0 Then ReturnPattern = txtPattern.Text
+        ' As in the preview, one character on the Custom tab is a custom pattern; "%" marks it so,
+        ' and "%d" gives the day number.
+        If (ReturnPattern.Length = 1) And (tabPattern.SelectedIndex = 1) Then ReturnPattern = "%" & ReturnPattern
 
     End Sub
 

@@ -36,6 +36,7 @@ Public Class DialogTests
         WithDialogs(Sub()
                         form.mnuInsFormat.MenuItems(4).PerformClick()
                         form.mnuInsFormat.MenuItems(5).PerformClick()
+                        form.mnuInsFormat.MenuItems(6).PerformClick()
                         form.mnuInsFormat.MenuItems(7).PerformClick()
                         form.mnuInsFormat.MenuItems(9).PerformClick()
                         form.mnuInsFormat.MenuItems(11).PerformClick()
@@ -49,6 +50,13 @@ Public Class DialogTests
                         dates.cmdOK.PerformClick()
                     End Sub,
                     Sub(dialog) dialog.Close(),
+                    Sub(dialog)
+                        ' One letter on the Custom tab, the day, is marked as a custom pattern.
+                        Dim dates As frmDateDiag = dialog
+                        dates.tabPattern.SelectedIndex = 1
+                        DoubleClick(dates.lstCustom, 0)
+                        dates.cmdOK.PerformClick()
+                    End Sub,
                     Sub(dialog)
                         Dim attribs As frmAttribDiag = dialog
                         DoubleClick(attribs.lstPatternSelect, 2)
@@ -77,7 +85,7 @@ Public Class DialogTests
                         groups.lstGroupSelect.SelectedIndex = 3
                         groups.cmdOK.PerformClick()
                     End Sub)
-        Assert.Equal("%m{D}%x{RSp}%z{SHA256}%i{, , 3, "" ""}%i%v{3}", form.cmbFormat.Text)
+        Assert.Equal("%m{D}%a{%d}%x{RSp}%z{SHA256}%i{, , 3, "" ""}%i%v{3}", form.cmbFormat.Text)
     End Sub
 
     <Fact>
