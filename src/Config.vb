@@ -331,6 +331,8 @@ Module Config
     Public Function ReadFloatKey(ByVal Section As String, ByVal Key As String, Optional ByVal DefaultValue As Object = 0.0, Optional ByVal Min As Object = Nothing, Optional ByVal Max As Object = Nothing) As Object
         'Read the value as a string, we want to handle the error differently
         Dim temp As Object = ReadStringKey(Section, Key, CStr(DefaultValue))
+        ' Text that is no number cannot be compared with the bounds, so it gives the default.
+        If Not IsNumeric(temp) Then temp = DefaultValue
         'Constrain if applicable
         If Not Min Is Nothing And temp < Min Then temp = DefaultValue
         ' As with Min, a value above Max is replaced by DefaultValue rather than set to Max.
