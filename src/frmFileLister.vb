@@ -366,6 +366,7 @@ Public Class frmFileLister
             RunListThread()
             mnuRun.Text = "Stop"
             mnuReset.Enabled = False
+            fraOptions.Enabled = False
         Else
             Try
                 ' Any exception from Abort is ignored; the cleanup below runs either way.
@@ -472,7 +473,6 @@ Public Class frmFileLister
         RegexErr = False ' Make sure we don't have extraneous forgotten values screwing up output
         LastSearchMatches = 0
         LastSearchLines = 0
-        fraOptions.Enabled = False
 
         ' (Re-)initialize RunVars. Shouldn't take up too many cycles. Done to preserve prior stuff for debugging, but also make sure we aren't loading previous loops.
         RunVars.OutputFormat = New ArrayList
