@@ -563,9 +563,13 @@ Public Class frmFileLister
                 ' RunVars.ClipboardText dereferenced by CleanupList() as needed
             End If
         Catch
+            ' The output was not written out, so the run ends as failed and no history is saved.
+            MsgBox("Output Error: The listing could not be written to its output.", MsgBoxStyle.Exclamation, "Output Error")
+            InvokeCleanup(False)
+            Exit Sub
         End Try
 
-        ' Reached only when no abort ended the thread above.
+        ' Reached only when no abort or output error ended the run above.
         InvokeCleanup(True)
     End Sub
 
