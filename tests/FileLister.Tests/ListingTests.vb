@@ -143,14 +143,7 @@ Public Class ListingTests
         Dim root As String = MakeTree()
         Dim form As frmFileLister = ShowForm(root, "%f%n", Path.Combine(root, "a.txt", "out.txt"))
         Dim caption As String = Nothing
-        WithDialogs(Sub()
-                        form.mnuRun.PerformClick()
-                        Dim until As Date = Date.Now.AddSeconds(30)
-                        Do While form.mnuRun.Text <> "Run" AndAlso Date.Now < until
-                            Application.DoEvents()
-                            Threading.Thread.Sleep(5)
-                        Loop
-                    End Sub,
+        WithDialogs(Sub() RunToEnd(form),
                     Sub(dialog)
                         caption = dialog.Text
                         dialog.Close()

@@ -44,9 +44,9 @@ Public MustInherit Class TempIniTest
     End Function
 
     ''' <summary>
-    ''' Runs the listing as menu Run does, waits until the run has ended and returns the output lines.
+    ''' Runs the listing as menu Run does and waits until the run has ended.
     ''' </summary>
-    Protected Shared Function RunAndWait(ByVal form As frmFileLister) As String()
+    Protected Shared Sub RunToEnd(ByVal form As frmFileLister)
         form.mnuRun.PerformClick()
         Dim until As Date = Date.Now.AddSeconds(30)
         Do While form.mnuRun.Text <> "Run" AndAlso Date.Now < until
@@ -54,6 +54,13 @@ Public MustInherit Class TempIniTest
             Threading.Thread.Sleep(5)
         Loop
         Assert.Equal("Run", form.mnuRun.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the listing to its end and returns the output lines.
+    ''' </summary>
+    Protected Shared Function RunAndWait(ByVal form As frmFileLister) As String()
+        RunToEnd(form)
         If form.optOutputClipboard.Checked Then Return Clipboard.GetText().Split(New String() {vbCrLf}, StringSplitOptions.None)
         Return File.ReadAllLines(form.cmbOutputFile.Text)
     End Function
