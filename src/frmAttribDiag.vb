@@ -5,7 +5,7 @@ Public Class frmAttribDiag
     ''' </summary>
     Private ReturnPattern As String = ""
 
-    Private Sub SizeDiag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub AttribDiag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
@@ -32,7 +32,7 @@ Public Class frmAttribDiag
         ReturnPattern = ""
     End Sub
 
-    Private Sub frmSizeDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmAttribDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Closing without a DialogResult makes ShowDialog report Cancel.
         If e.KeyCode = Keys.Escape Then Close()
     End Sub

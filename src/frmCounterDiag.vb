@@ -8,7 +8,7 @@ Public Class frmCounterDiag
     Dim CounterPattern As String = ""
 #End Region
 #Region " Utility Routines "
-    Private Sub SizeDiag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub CounterDiag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         txtStart.Text = "0"
         txtStep.Text = "1"
         txtPadLen.Text = "0"
@@ -112,7 +112,7 @@ Public Class frmCounterDiag
     End Sub
 #End Region
 #Region " Key-handling Routines "
-    Private Sub frmSizeDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmCounterDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then Close()
     End Sub
 #End Region

@@ -17,7 +17,7 @@ Public Class frmDateDiag
 
     End Sub
 
-    Private Sub SizeDiag_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DateDiag_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         RefreshExample()
     End Sub
 
@@ -71,13 +71,13 @@ Public Class frmDateDiag
 
     End Sub
 
-    Private Sub frmSizeDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmDateDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Closing a modal dialog this way gives Cancel. KeyPreview lets the form see the key
         ' first.
         If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
-    Private Sub lstPatternSelect_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstCustom.DoubleClick
+    Private Sub lstCustom_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstCustom.DoubleClick
         'When user double clicks a custom pattern,
         'insert it at the current cursor location.
         'Hard code the strings for simplicity (and in the order as they appear in the list)

@@ -6,7 +6,7 @@ Public Class frmGroupDiag
     Dim ReturnGroup As Integer = 0
     Dim RegexString As String
 
-    Private Sub SizeDiag_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub GroupDiag_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Regex.Matches throws if RegexString is Nothing, as when the form is shown without
         ' MyShowDialog; the Catch then lists plain groups 1 to 10.
         Try
@@ -49,7 +49,7 @@ Public Class frmGroupDiag
         End If
     End Sub
 
-    Private Sub frmSizeDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmGroupDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 

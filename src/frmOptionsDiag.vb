@@ -26,7 +26,7 @@ Public Class frmOptionsDiag
         ProgramOptions.DefaultHash = txtDefHash.Text
     End Sub
 
-    Private Sub frmSizeDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmOptionsDiag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         ' Escape closes without touching the shared options.
         If e.KeyCode = Windows.Forms.Keys.Escape Then Me.Close()
