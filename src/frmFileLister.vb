@@ -749,7 +749,7 @@ Public Class frmFileLister
     Private Sub CompileOutputFormat(ByVal OutputFormat As String)
         ' Compile the formatting string for faster looped processing into RunVars.OutputFormat
 
-        Dim loc3, loc2 As Integer, loc1 As Integer, Opcode As OFOpcodeEnum, end2 As Integer, Opcode2 As OFOpcodeEnum, PatternPos As Integer
+        Dim CloseBrace As Integer, Opcode As OFOpcodeEnum, PatternPos As Integer
 
         For PatternPos = 0 To OutputFormat.Length - 1
             Dim SkipAmt As Integer = 1 ' Should be redundant
@@ -780,11 +780,11 @@ Public Class frmFileLister
                         ' at the "{". A size parameter therefore holds at most two characters:
                         ' "%s{KB}" and "%s{A,}" compile, while "%s{KB,}" throws the size syntax
                         ' error.
-                        end2 = OutputFormat.IndexOf("}", PatternPos + 2, Math.Min(4, OutputFormat.Length - (PatternPos + 2)))
-                        If end2 > -1 Then
+                        CloseBrace = OutputFormat.IndexOf("}", PatternPos + 2, Math.Min(4, OutputFormat.Length - (PatternPos + 2)))
+                        If CloseBrace > -1 Then
 
-                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.FileSize, CompileFilesize(OutputFormat.Substring(PatternPos + (2 + 1), end2 - (PatternPos + (2 + 1))))))
-                            PatternPos = end2
+                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.FileSize, CompileFilesize(OutputFormat.Substring(PatternPos + 3, CloseBrace - (PatternPos + 3)))))
+                            PatternPos = CloseBrace
                             SkipAmt = 0
                         Else
                             Throw New MyError("A syntax error was detected in your size parameters. Aborting process.")
@@ -799,10 +799,10 @@ Public Class frmFileLister
                     If OutputFormat(PatternPos + 1) = "a" Then Opcode = OFOpcodeEnum.FileAccessDate
 
                     If SafeStringReadAhead(OutputFormat, PatternPos + 2) = "{" Then
-                        loc2 = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
-                        If loc2 > -1 Then
-                            RunVars.OutputFormat.Add(New OFOpcode(Opcode, New DateOpOptions(OutputFormat.Substring(PatternPos + (2 + 1), loc2 - (PatternPos + (2 + 1))))))
-                            PatternPos = loc2
+                        CloseBrace = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
+                        If CloseBrace > -1 Then
+                            RunVars.OutputFormat.Add(New OFOpcode(Opcode, New DateOpOptions(OutputFormat.Substring(PatternPos + 3, CloseBrace - (PatternPos + 3)))))
+                            PatternPos = CloseBrace
                             SkipAmt = 0
                         Else
                             Throw New MyError("A syntax error was detected in your date parameters. Aborting process.")
@@ -811,26 +811,26 @@ Public Class frmFileLister
                         RunVars.OutputFormat.Add(New OFOpcode(Opcode, New DateOpOptions(ProgramOptions.DefaultDateTimeFormat)))
                     End If
                 ElseIf Readahead = "x" OrElse Readahead = "y" Then
-                    If OutputFormat(PatternPos + 1) = "x" Then Opcode2 = OFOpcodeEnum.FileAttribAbbrev
-                    If OutputFormat(PatternPos + 1) = "y" Then Opcode2 = OFOpcodeEnum.FileAttribFull
+                    If OutputFormat(PatternPos + 1) = "x" Then Opcode = OFOpcodeEnum.FileAttribAbbrev
+                    If OutputFormat(PatternPos + 1) = "y" Then Opcode = OFOpcodeEnum.FileAttribFull
                     If SafeStringReadAhead(OutputFormat, PatternPos + 2) = "{" Then
-                        loc2 = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
-                        If loc2 > -1 Then
-                            RunVars.OutputFormat.Add(New OFOpcode(Opcode2, New AttribOpOptions(OutputFormat.Substring(PatternPos + (2 + 1), loc2 - (PatternPos + (2 + 1))))))
-                            PatternPos = loc2
+                        CloseBrace = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
+                        If CloseBrace > -1 Then
+                            RunVars.OutputFormat.Add(New OFOpcode(Opcode, New AttribOpOptions(OutputFormat.Substring(PatternPos + 3, CloseBrace - (PatternPos + 3)))))
+                            PatternPos = CloseBrace
                             SkipAmt = 0
                         Else
                             Throw New MyError("A syntax error was detected in your attribute parameters. Aborting process.")
                         End If
                     Else
-                        RunVars.OutputFormat.Add(New OFOpcode(Opcode2, New AttribOpOptions(ProgramOptions.DefaultAttribFormat)))
+                        RunVars.OutputFormat.Add(New OFOpcode(Opcode, New AttribOpOptions(ProgramOptions.DefaultAttribFormat)))
                     End If
                 ElseIf Readahead = "z" Then
                     If SafeStringReadAhead(OutputFormat, PatternPos + 2) = "{" Then
-                        loc3 = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
-                        If loc3 > -1 Then
-                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.FileHash, CompileHashCode(OutputFormat.Substring(PatternPos + 3, loc3 - (PatternPos + 3)))))
-                            PatternPos = loc3
+                        CloseBrace = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
+                        If CloseBrace > -1 Then
+                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.FileHash, CompileHashCode(OutputFormat.Substring(PatternPos + 3, CloseBrace - (PatternPos + 3)))))
+                            PatternPos = CloseBrace
                             SkipAmt = 0
                         Else
                             Throw New MyError("A syntax error was detected in your hash parameters. Aborting process.")
@@ -840,14 +840,14 @@ Public Class frmFileLister
                     End If
                 ElseIf Readahead = "v" Then
                     If SafeStringReadAhead(OutputFormat, PatternPos + 2) = "{" Then
-                        loc1 = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
-                        If loc1 > -1 Then
+                        CloseBrace = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
+                        If CloseBrace > -1 Then
                             ' The text between the braces is converted to Integer implicitly. A
                             ' non-numeric value throws an InvalidCastException, which reaches the
                             ' general handler in StartList rather than the MyError message.
-                            Dim loc4 As Integer = OutputFormat.Substring(PatternPos + 3, loc1 - (PatternPos + 3))
-                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.CaptureGroup, New GroupOpOptions(loc4)))
-                            PatternPos = loc1
+                            Dim GroupNumber As Integer = OutputFormat.Substring(PatternPos + 3, CloseBrace - (PatternPos + 3))
+                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.CaptureGroup, New GroupOpOptions(GroupNumber)))
+                            PatternPos = CloseBrace
                             SkipAmt = 0
                         Else
                             Throw New MyError("A syntax error was detected in your capturing group parameters. Aborting process.")
@@ -858,10 +858,10 @@ Public Class frmFileLister
                     End If
                 ElseIf Readahead = "i" Then
                     If SafeStringReadAhead(OutputFormat, PatternPos + 2) = "{" Then
-                        loc3 = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
-                        If loc3 > -1 Then
-                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.Counter, CompileCounter(OutputFormat.Substring(PatternPos + 3, loc3 - (PatternPos + 3)))))
-                            PatternPos = loc3
+                        CloseBrace = OutputFormat.IndexOf("}", PatternPos + 2, OutputFormat.Length - (PatternPos + 2))
+                        If CloseBrace > -1 Then
+                            RunVars.OutputFormat.Add(New OFOpcode(OFOpcodeEnum.Counter, CompileCounter(OutputFormat.Substring(PatternPos + 3, CloseBrace - (PatternPos + 3)))))
+                            PatternPos = CloseBrace
                             SkipAmt = 0
                         Else
                             Throw New MyError("A syntax error was detected in your counter parameters. Aborting process.")
