@@ -35,7 +35,7 @@ Public Function ResizeBytes(ByVal Size As Double, _
                 If (Size / 1024) <= 1 Then Exit Do
             Else
                 'Break down to the specified order
-                If Count >= CType(Order, Short) Then Exit Do
+                If Count >= Order Then Exit Do
             End If
 
             'Do the shift

@@ -101,7 +101,7 @@ Public Class frmCounterDiag
                 For l As Short = 0 To CShort(a.Count - 2)
                     CounterPattern &= CStr(a(l)) & ", "
                 Next
-                CounterPattern &= CStr(a(CInt(a.Count - 1)))
+                CounterPattern &= CStr(a(a.Count - 1))
             End If
         Catch
             CounterPattern = ""
